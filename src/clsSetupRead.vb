@@ -1590,8 +1590,8 @@ Public Class clsSetupRead
                 Case 198
                     CurrentSetup.DrugBogoGubun = Left(Value, 1)
                     CurrentSetup.JojeLockGubun = Mid(Value, 3, 1)
-                    XmlMake(doc, pnode, cNode, Attr, "Setup200", CurrentSetup.Setup200)
-                    XmlMake(doc, pnode, cNode, Attr, "Setup201", CurrentSetup.Setup201)
+                    XmlMake(doc, pnode, cNode, Attr, "DrugBogoGubun", CurrentSetup.DrugBogoGubun)
+                    XmlMake(doc, pnode, cNode, Attr, "JojeLockGubun", CurrentSetup.JojeLockGubun)
                 Case 199 '수가정산 보드창 하단요약안내문구 적용
                     CurrentSetup.Setup224 = Left(Value, 1)
                     If UCase(CurrentSetup.Setup224) <> "Y" Then CurrentSetup.Setup224 = "N"
