@@ -380,10 +380,10 @@ Public Class clsSetupRead
                     XmlMake(doc, pnode, cNode, Attr, "Setup57", CurrentSetup.Setup57)
                 Case "49"   '예약출력경로
                     CurrentSetup.Setup26 = Value
-                    XmlMake(doc, pnode, cNode, Attr, "JusasilPrt", CurrentSetup.JusasilPrt)
+                    XmlMake(doc, pnode, cNode, Attr, "Setup26", CurrentSetup.Setup26)
                 Case "50"   '접수평가출력경로
                     CurrentSetup.Setup27 = Value
-                    XmlMake(doc, pnode, cNode, Attr, "Setup26", CurrentSetup.Setup26)
+                    XmlMake(doc, pnode, cNode, Attr, "Setup27", CurrentSetup.Setup27)
                 Case "51"   '명찰출력경로
                     CurrentSetup.MyungPrt = Value
                     XmlMake(doc, pnode, cNode, Attr, "MyungPrt", CurrentSetup.MyungPrt)
@@ -699,7 +699,7 @@ Public Class clsSetupRead
                         CurrentSetup.Setup146 = Mid(Value, 5, 1)
                         CurrentSetup.Setup147 = ""
                         If UCase(CurrentSetup.Setup146) = "Y" Then CurrentSetup.Setup147 = Temp(3)
-                        If Temp.Length > 4 Then
+                        If Temp.Length > 5 Then
                             '>set1.MFC수 / setup2.1=thread수(최대2개)
                             '현재2022-11-09로 1개jin, 하나 read
                             '별도 setup추가가능
@@ -960,7 +960,7 @@ Public Class clsSetupRead
                     Else
                         CurrentSetup.SanjaeYn = False
                     End If
-                    XmlMake(doc, pnode, cNode, Attr, "IhakYn", CurrentSetup.XrayYn)
+                    XmlMake(doc, pnode, cNode, Attr, "XrayYn", CurrentSetup.XrayYn)
                     XmlMake(doc, pnode, cNode, Attr, "SanjaeYn", CurrentSetup.SanjaeYn)
                 Case 66
                     If UCase(Trim(Value)) = "Y" Then
@@ -1033,7 +1033,7 @@ Public Class clsSetupRead
 
                     XmlMake(doc, pnode, cNode, Attr, "Setup64", CurrentSetup.Setup64)
                     XmlMake(doc, pnode, cNode, Attr, "Setup161", CurrentSetup.Setup161)
-                    XmlMake(doc, pnode, cNode, Attr, "Setup178", CurrentSetup.Setup161)
+                    XmlMake(doc, pnode, cNode, Attr, "Setup178", CurrentSetup.Setup178)
                 Case 82 '퇴사/입사 날짜 활성화.(10번)
                     CurrentSetup.Setup65 = Value
                     XmlMake(doc, pnode, cNode, Attr, "Setup65", CurrentSetup.Setup65)
@@ -1315,7 +1315,7 @@ Public Class clsSetupRead
                     XmlMake(doc, pnode, cNode, Attr, "Setup186", CurrentSetup.Setup186)
                 Case 144 'Setup190
                     CurrentSetup.Setup190 = Value
-                    XmlMake(doc, pnode, cNode, Attr, "Setup190", CurrentSetup.Setup186)
+                    XmlMake(doc, pnode, cNode, Attr, "Setup190", CurrentSetup.Setup190)
                 Case 145 'Setup194
                     CurrentSetup.Setup194 = Value
                     XmlMake(doc, pnode, cNode, Attr, "Setup194", CurrentSetup.Setup194)
@@ -1330,7 +1330,7 @@ Public Class clsSetupRead
                     XmlMake(doc, pnode, cNode, Attr, "Setup197", CurrentSetup.Setup197)
                 Case 149 'Setup198
                     CurrentSetup.Setup198 = Value
-                    XmlMake(doc, pnode, cNode, Attr, "Setup198", CurrentSetup.Setup186)
+                    XmlMake(doc, pnode, cNode, Attr, "Setup198", CurrentSetup.Setup198)
                 Case 150 'Setup202, Setup203, Setup231
                     CurrentSetup.Setup202 = Left(Value, 1)
                     CurrentSetup.Setup203 = Mid(Value, 3, 8)
@@ -1634,7 +1634,7 @@ Public Class clsSetupRead
                     CurrentSetup.Setup36 = ""
                     ' The tail from position 3 is kept only when the flag is Y.
                     If UCase(CurrentSetup.YoungsuPrt) = "Y" Then CurrentSetup.Setup36 = Trim(Mid(Value, 3))
-                    XmlMake(doc, pnode, cNode, Attr, "Setup35", CurrentSetup.YoungsuPrt)
+                    XmlMake(doc, pnode, cNode, Attr, "YoungsuPrt", CurrentSetup.YoungsuPrt)
                     XmlMake(doc, pnode, cNode, Attr, "Setup36", CurrentSetup.Setup36)
                 Case 206
                     CurrentSetup.Setup25 = Trim(Value)
@@ -1815,10 +1815,10 @@ Public Class clsSetupRead
                     XmlMake(doc, cnode, cnode1, attr, "SangHo", KwaSetups(kwamok).SangHo)
                 Case 6 'Daepyo
                     KwaSetups(kwamok).Daepyo = strValue
-                    XmlMake(doc, cnode, cnode1, attr, "SangHo", KwaSetups(kwamok).SangHo)
+                    XmlMake(doc, cnode, cnode1, attr, "Daepyo", KwaSetups(kwamok).Daepyo)
                 Case 7 'SaupNo
                     KwaSetups(kwamok).SaupNo = strValue
-                    XmlMake(doc, cnode, cnode1, attr, "SangHo", KwaSetups(kwamok).SangHo)
+                    XmlMake(doc, cnode, cnode1, attr, "SaupNo", KwaSetups(kwamok).SaupNo)
                 Case 8 'TelNo
                     KwaSetups(kwamok).TelNo = strValue
                     XmlMake(doc, cnode, cnode1, attr, "TelNo", KwaSetups(kwamok).TelNo)

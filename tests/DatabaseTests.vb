@@ -159,4 +159,25 @@ Public Class DatabaseTests
         Assert.EndsWith("<사업자Setup><사업자1><Yoyangno Name=""Yoyangno"" Value=""12345678"" /><SangHo Name=""SangHo"" Value=""본원"" /></사업자1>" &
                         "<사업자3><SangHo Name=""SangHo"" Value=""분원"" /></사업자3></사업자Setup>", Xml)
     End Sub
+
+    <Fact>
+    Public Sub EachXmlNodeCarriesTheFieldThatItsRowSets()
+        Dim Xml As String = ""
+        WriteSuClient(LocalSuClient, Password, "49=reserve", "50=evaluation")
+        SetRows({"00", "18", "Y,Y,Y,x,1"}, {"00", "65", "Y,N"}, {"00", "81", "N,1,,3"}, {"00", "144", "b"},
+                {"00", "143", "Y,a"}, {"00", "149", "c"}, {"00", "205", "Y,d"},
+                {"01", "5", "본원"}, {"01", "6", "홍길동"}, {"01", "7", "123-45-67890"})
+        Dim Record = Setup.SetupRead(True, Con, Master, False, Xml)
+        Assert.Equal("x", Record.Setup147)
+        Assert.Equal("", Record.ttsjin)
+        For Each Node In {"<Setup26 Name=""Setup26"" Value=""reserve"" />", "<Setup27 Name=""Setup27"" Value=""evaluation"" />",
+                          "<XrayYn Name=""XrayYn"" Value=""True"" />", "<Setup178 Name=""Setup178"" Value=""3"" />",
+                          "<Setup190 Name=""Setup190"" Value=""b"" />", "<Setup198 Name=""Setup198"" Value=""c"" />",
+                          "<YoungsuPrt Name=""YoungsuPrt"" Value=""Y"" />"}
+            Assert.Contains(Node, Xml)
+        Next
+
+        Setup.SaupSetupRead(Con, Master, False, Xml)
+        Assert.Contains("<Daepyo Name=""Daepyo"" Value=""홍길동"" /><SaupNo Name=""SaupNo"" Value=""123-45-67890"" />", Xml)
+    End Sub
 End Class
