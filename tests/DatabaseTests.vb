@@ -19,6 +19,12 @@ Public Class DatabaseTests
         Return Setup.SetupRead(True, Con, Master)
     End Function
 
+    Private Function ReadUnits(ByRef Xml As String, ParamArray Rows As String()()) As KwaSuRec()
+        SetRows(Rows)
+        Setup.ConnectionOpen(Con)
+        Return Setup.SaupSetupRead(Con, Master, False, Xml)
+    End Function
+
     <Fact>
     Public Sub ConnectionOpenOpensTheDatabaseOfSuClientIni()
         Assert.True(Setup.ConnectionOpen(Con))
@@ -61,9 +67,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub SaupSetupReadFillsTheUnitRecords()
         Dim Xml As String = ""
-        SetRows({"00", "1", "예시의원"}, {"02", "1", "12345678"}, {"02", "12", "Seoul/Jongno "})
-        Setup.ConnectionOpen(Con)
-        Dim Units = Setup.SaupSetupRead(Con, Master, False, Xml)
+        Dim Units = ReadUnits(Xml, {"00", "1", "예시의원"}, {"02", "1", "12345678"}, {"02", "12", "Seoul/Jongno "})
         Assert.Equal(2, UBound(Units))
         Assert.Equal("12345678", Units(2).Yoyangno)
         Assert.Equal("Seoul\Jongno", Units(2).Address)
@@ -73,9 +77,7 @@ Public Class DatabaseTests
     Public Sub SaupSetupReadWithoutUnitRowsShowsItsMessageAndGivesNothing()
         Dim Xml As String = "before"
         Dim Units As KwaSuRec() = {}
-        SetRows({"00", "1", "예시의원"})
-        Setup.ConnectionOpen(Con)
-        Assert.Equal("환경설정(서버)을 확인하세요.", CloseMessageBox(Sub() Units = Setup.SaupSetupRead(Con, Master, False, Xml)))
+        Assert.Equal("환경설정(서버)을 확인하세요.", CloseMessageBox(Sub() Units = ReadUnits(Xml, {"00", "1", "예시의원"})))
         Assert.Null(Units)
         Assert.Equal("before", Xml)
     End Sub
@@ -151,9 +153,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub SaupSetupReadGroupsEachUnitUnderOneElement()
         Dim Xml As String = ""
-        SetRows({"01", "1", "12345678"}, {"01", "5", "본원"}, {"03", "5", "분원"})
-        Setup.ConnectionOpen(Con)
-        Dim Units = Setup.SaupSetupRead(Con, Master, False, Xml)
+        Dim Units = ReadUnits(Xml, {"01", "1", "12345678"}, {"01", "5", "본원"}, {"03", "5", "분원"})
         Assert.Equal(3, UBound(Units))
         Assert.Null(Units(2).SangHo)
         Assert.EndsWith("<사업자Setup><사업자1><Yoyangno Name=""Yoyangno"" Value=""12345678"" /><SangHo Name=""SangHo"" Value=""본원"" /></사업자1>" &
