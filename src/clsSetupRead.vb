@@ -133,8 +133,8 @@ Public Class clsSetupRead
     ''' <summary>
     ''' Fills CurrentSetup first from the workstation INI and then from the clinic-wide database
     ''' rows. Returns the record and sets xmlString to a &lt;Setup&gt; document with one &lt;X
-    ''' Name="X" Value="..."/&gt; child per stored field. If no '00' rows exist, it shows a message
-    ''' and returns Nothing, and xmlString is left as it was.
+    ''' Name="X" Value="..."/&gt; child per stored field. If the connection fails or no '00' rows
+    ''' exist, it shows a message and returns Nothing, and xmlString is left as it was.
     ''' </summary>
     Public Function [SetupRead](ByRef ConTrue As Boolean, ByRef Con As MySqlConnection, Optional ByRef SetupPath As String = "", Optional ByRef MsgNonDisplay As Boolean = False, Optional ByRef xmlString As String = "") As SuRec
         Dim doc As XmlDocument = New XmlDocument()
@@ -533,7 +533,7 @@ Public Class clsSetupRead
 
 
         'db에서 setup정보 읽어옴.
-        ConnectionOpen(Con, True)
+        If Not ConnectionOpen(Con, True) Then Return Nothing
         ' su_kwamok '00' holds the clinic-wide rows. SaupSetupRead reads the per-unit codes. No
         ' ORDER BY is needed here because each su_no is handled independently.
         sQuery = "SELECT su_no, su_value FROM cs2002.setup"

@@ -54,9 +54,16 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub SetupReadWithoutClinicRowsShowsItsMessageAndGivesNothing()
+    Public Sub SetupReadWithoutConnectionOrClinicRowsShowsItsMessageAndGivesNothing()
         Dim Xml As String = "before"
         Dim Record As New SuRec With {.ServerPath = "before"}
+        WriteSuClient(LocalSuClient, "wrong")
+        Assert.Equal("Database연결에 실패하였습니다.", CloseMessageBox(Sub() Record = Setup.SetupRead(True, Con, Master, False, Xml)))
+        Assert.Null(Record.ServerPath)
+        Assert.Null(Con)
+
+        WriteSuClient(LocalSuClient, Password)
+        Record.ServerPath = "before"
         SetRows({"01", "1", "12345678"})
         Assert.Equal("환경설정(서버)을 확인하세요.", CloseMessageBox(Sub() Record = Setup.SetupRead(True, Con, Master, False, Xml)))
         Assert.Null(Record.ServerPath)
