@@ -698,7 +698,7 @@ Public Class clsSetupRead
                         If UCase(Mid(Value, 3, 1)) = "Y" Then CurrentSetup.Setup71 = "Y"
                         CurrentSetup.Setup146 = Mid(Value, 5, 1)
                         CurrentSetup.Setup147 = ""
-                        If UCase(CurrentSetup.Setup146) = "Y" Then CurrentSetup.Setup147 = Temp(3)
+                        If UCase(CurrentSetup.Setup146) = "Y" Then CurrentSetup.Setup147 = getValue(Value, 3)
                         If Temp.Length > 5 Then
                             '>set1.MFC수 / setup2.1=thread수(최대2개)
                             '현재2022-11-09로 1개jin, 하나 read
@@ -1166,7 +1166,7 @@ Public Class clsSetupRead
                 Case 116 'Setup115, Setup116
                     CurrentSetup.Setup115 = Left(Value, 1)
                     CurrentSetup.Setup116 = Mid(Value, 3, 2)
-                    CurrentSetup.Setup116 = 7
+                    If Not IsNumeric(CurrentSetup.Setup116) Then CurrentSetup.Setup116 = 7
                     If IsNumeric(CurrentSetup.Setup116) Then CurrentSetup.Setup116 = CInt(CShort(CurrentSetup.Setup116))
                     If CurrentSetup.Setup116 > 7 Then CurrentSetup.Setup116 = 7
                     XmlMake(doc, pnode, cNode, Attr, "Setup115", CurrentSetup.Setup115)
@@ -1604,7 +1604,7 @@ Public Class clsSetupRead
                     If UCase(CurrentSetup.Setup226) <> "Y" Then CurrentSetup.Setup226 = "N"
                     CurrentSetup.UseReading = (getValue(CurrentSetup.Setup226, 0) = "Y")
                     CurrentSetup.Setup241 = Mid(Value, 3, 1)
-                    If UCase(CurrentSetup.Setup241) <> "Y" Then CurrentSetup.Setup226 = "N"
+                    If UCase(CurrentSetup.Setup241) <> "Y" Then CurrentSetup.Setup241 = "N"
                     CurrentSetup.ReadingSetting = getValue(Value, 2)
                     XmlMake(doc, pnode, cNode, Attr, "Setup226", CurrentSetup.Setup226)
                     XmlMake(doc, pnode, cNode, Attr, "Setup241", CurrentSetup.Setup241)

@@ -158,6 +158,15 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub ShortRowsAndSecondFlagsKeepTheirOwnValues()
+        Dim Record = ReadSetup({"00", "18", "Y,Y,Y"}, {"00", "116", "Y,03"}, {"00", "200", "Y,n"})
+        Assert.Equal("", Record.Setup147)
+        Assert.Equal("3", Record.Setup116)
+        Assert.Equal("Y", Record.Setup226)
+        Assert.Equal("N", Record.Setup241)
+    End Sub
+
+    <Fact>
     Public Sub SaupSetupReadGroupsEachUnitUnderOneElement()
         Dim Xml As String = ""
         Dim Units = ReadUnits(Xml, {"01", "1", "12345678"}, {"01", "5", "본원"}, {"03", "5", "분원"})
