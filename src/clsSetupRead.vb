@@ -2222,7 +2222,7 @@ Public Class clsSetupRead
 
         Try
             If System.IO.File.Exists(File) = False Then
-                System.IO.File.Create(File)
+                System.IO.File.Create(File).Close()
             End If
         Catch ex As Exception
         End Try
