@@ -136,7 +136,7 @@ Public Class clsSetupRead
     ''' Name="X" Value="..."/&gt; child per stored field. If the connection fails or no '00' rows
     ''' exist, it shows a message and returns Nothing, and xmlString is left as it was.
     ''' </summary>
-    Public Function [SetupRead](ByRef ConTrue As Boolean, ByRef Con As MySqlConnection, Optional ByRef SetupPath As String = "", Optional ByRef MsgNonDisplay As Boolean = False, Optional ByRef xmlString As String = "") As SuRec
+    Public Function SetupRead(ByRef ConTrue As Boolean, ByRef Con As MySqlConnection, Optional ByRef SetupPath As String = "", Optional ByRef MsgNonDisplay As Boolean = False, Optional ByRef xmlString As String = "") As SuRec
         Dim doc As XmlDocument = New XmlDocument()
 
         Dim declNode As XmlNode
@@ -1729,7 +1729,7 @@ Public Class clsSetupRead
     ''' per unit. With no rows it shows a message and returns Nothing. This method does not open
     ''' Con, so the caller must pass an open connection.
     ''' </summary>
-    Public Function [SaupSetupRead](ByRef Con As MySqlConnection, Optional ByRef SetupPath As String = "", Optional ByRef MsgNonDisplay As Boolean = False, Optional ByRef xmlString As String = "") As KwaSuRec()
+    Public Function SaupSetupRead(ByRef Con As MySqlConnection, Optional ByRef SetupPath As String = "", Optional ByRef MsgNonDisplay As Boolean = False, Optional ByRef xmlString As String = "") As KwaSuRec()
         Dim doc As XmlDocument = New XmlDocument()
 
         Dim declNode As XmlNode
@@ -1999,7 +1999,7 @@ Public Class clsSetupRead
     ''' Produces as text the same &lt;Name Name="..." Value="..."/&gt; shape that XmlMake builds as
     ''' nodes.
     ''' </summary>
-    Private Function [XmlMakeSaup](Name As String, Value As String) As String
+    Private Function XmlMakeSaup(Name As String, Value As String) As String
         Return "<" & Name & " Name=""" & Name & """ Value=""" & Value & """ />"
     End Function
 
