@@ -158,9 +158,9 @@ Public Class clsSetupRead
 
         SuPath = Trim(SetupPath)
         If Trim(SuPath) <> "" And Right(SuPath, 1) <> "\" Then SuPath = SuPath & "\"
-        ' Attribute 16 asks Dir for directories, so a non-empty result means SuPath names an
+        ' vbDirectory asks Dir for directories, so a non-empty result means SuPath names an
         ' existing folder. Otherwise the path comes from eSetup.ini through BasePathSeek.
-        If Trim(SuPath) = "" Or Dir(SuPath, 16) = "" Then
+        If Trim(SuPath) = "" Or Dir(SuPath, vbDirectory) = "" Then
             BasePathSeek("")
         End If
         ' The workstation copy in the startup folder is what this method and dbLoad read. The
@@ -1749,7 +1749,7 @@ Public Class clsSetupRead
         Dim SusaSubType As Short
         SuPath = Trim(SetupPath)
         If Trim(SuPath) <> "" And Right(SuPath, 1) <> "\" Then SuPath = SuPath & "\"
-        If Trim(SuPath) = "" Or Dir(SuPath, 16) = "" Then
+        If Trim(SuPath) = "" Or Dir(SuPath, vbDirectory) = "" Then
             ' Falls back to the folder of the running executable.
             SuPath = loadPathSeek(My.Application.Info.DirectoryPath & "\")
         End If
