@@ -12,8 +12,7 @@ Module ModExtension
             Return value(index)
         End If
 
-        Dim nullValue As T = Nothing
-        Return nullValue
+        Return Nothing
     End Function
 
 
@@ -23,7 +22,6 @@ Module ModExtension
             Return value(index)
         End If
 
-        Dim nullValue As T = Nothing
-        Return nullValue
+        Return Nothing
     End Function
 End Module

@@ -176,7 +176,7 @@ Public Class clsSetupRead
             System.IO.File.Copy(SuCode, SuClient)
         End If
 
-        Dim Buffer As Text.StringBuilder
+        Dim Buffer As StringBuilder
 
         Dim lpApplicationName As String
         Dim lpDefault As String
@@ -203,12 +203,10 @@ Public Class clsSetupRead
             Name = Format(RecNo, "00")
             lpDefault = " "
             GetPrivateProfileString(lpApplicationName, Name, lpDefault, Buffer, Buffer.Capacity, SuClient)
-            Dim TmpStr As String = Buffer.ToString
-            Dim Cnt As Integer = 0
-            ' GetStr with Cnt = 0 walks the whole string, removing NULs and turning every
+            ' GetStr with no size walks the whole string, removing NULs and turning every
             ' apostrophe into a backtick. An INI value therefore never reaches the record with a
             ' "'" in it.
-            Value = RTrim(GetStr(TmpStr, Cnt)) '읽어온 값을 value 변수에 넣어준다.
+            Value = RTrim(GetStr(Buffer.ToString)) '읽어온 값을 value 변수에 넣어준다.
 
             ' Name is compared as text. The numeric keys from 100 upward only match their plain
             ' digit strings.
@@ -670,9 +668,8 @@ Public Class clsSetupRead
                     XmlMake(doc, pnode, cNode, Attr, "PMagam", CurrentSetup.PMagam)
                     XmlMake(doc, pnode, cNode, Attr, "SMagam", CurrentSetup.SMagam)
                 Case 15
-                    getValue(Value, 0)
                     CurrentSetup.Jaboyn = (getValue(Value, 0)?.ToUpper = "Y")
-                    CurrentSetup.Setup19 = (getValue(Value, 1))
+                    CurrentSetup.Setup19 = getValue(Value, 1)
                     CurrentSetup.PacsComplete = (getValue(Value, 3)?.ToUpper = "Y")
                     XmlMake(doc, pnode, cNode, Attr, "Jaboyn", CurrentSetup.Jaboyn)
                     XmlMake(doc, pnode, cNode, Attr, "Setup19", CurrentSetup.Setup19)
@@ -703,9 +700,7 @@ Public Class clsSetupRead
                             '>set1.MFC수 / setup2.1=thread수(최대2개)
                             '현재2022-11-09로 1개jin, 하나 read
                             '별도 setup추가가능
-                            CurrentSetup.ttsjin = ""
                             CurrentSetup.ttsjin = Temp(4)
-                            CurrentSetup.ttsread = ""
                             CurrentSetup.ttsread = Temp(5)
                         Else
                             CurrentSetup.ttsjin = ""
@@ -916,8 +911,8 @@ Public Class clsSetupRead
                     XmlMake(doc, pnode, cNode, Attr, "Setup5", CurrentSetup.Setup5)
                 Case 59
                     ' This compares case-sensitively: a lower-case "y" reads as False. The same
-                    ' holds for every IIf test in rows 215 to 223.
-                    CurrentSetup.YeyakNotAuto = IIf(Left(Value, 1) = "Y", True, False)
+                    ' holds for the tests of rows 215 to 223.
+                    CurrentSetup.YeyakNotAuto = (Left(Value, 1) = "Y")
                 Case 60
                     CurrentSetup.Setup9 = Value
                     XmlMake(doc, pnode, cNode, Attr, "Setup9", CurrentSetup.Setup9)
@@ -1167,7 +1162,7 @@ Public Class clsSetupRead
                     CurrentSetup.Setup115 = Left(Value, 1)
                     CurrentSetup.Setup116 = Mid(Value, 3, 2)
                     If Not IsNumeric(CurrentSetup.Setup116) Then CurrentSetup.Setup116 = 7
-                    If IsNumeric(CurrentSetup.Setup116) Then CurrentSetup.Setup116 = CInt(CShort(CurrentSetup.Setup116))
+                    If IsNumeric(CurrentSetup.Setup116) Then CurrentSetup.Setup116 = CShort(CurrentSetup.Setup116)
                     If CurrentSetup.Setup116 > 7 Then CurrentSetup.Setup116 = 7
                     XmlMake(doc, pnode, cNode, Attr, "Setup115", CurrentSetup.Setup115)
                     XmlMake(doc, pnode, cNode, Attr, "Setup116", CurrentSetup.Setup116)
@@ -1660,7 +1655,7 @@ Public Class clsSetupRead
                     CurrentSetup.UseChuna = Trim(Value)
                 Case 215 '간호업무 사용, DESC사용
                     CurrentSetup.GanhoGubun = Left(Value, 1)
-                    CurrentSetup.GanhoDESC = IIf(UCase(Mid(Value, 3, 1)) = "Y", True, False)
+                    CurrentSetup.GanhoDESC = (UCase(Mid(Value, 3, 1)) = "Y")
                 Case 216 '항시로그인, 진찰대기시간
                     CurrentSetup.NewByEntry = getValue(Value, 0)
                     CurrentSetup.NewJinchal = getValue(Value, 1)
@@ -1668,15 +1663,15 @@ Public Class clsSetupRead
                 Case 218 '환자정보 입력 화면 tab 체크 로직
                     ' This test is inverted: "Y" sets TitleInfoSetting to False, and anything
                     ' else, including blank, sets it True.
-                    CurrentSetup.TitleInfoSetting = IIf(Left(Value, 1) = "Y", False, True)
+                    CurrentSetup.TitleInfoSetting = (Left(Value, 1) <> "Y")
                 Case 219 '공용양식 및 mmse사용
-                    CurrentSetup.UseCommonForm = IIf(Left(Value, 1) = "Y", True, False)
-                    CurrentSetup.UseMMSE = IIf(Mid(Value, 3, 1) = "Y", True, False)
+                    CurrentSetup.UseCommonForm = (Left(Value, 1) = "Y")
+                    CurrentSetup.UseMMSE = (Mid(Value, 3, 1) = "Y")
                 Case 220 '인터락 조치간병실입력완료시 접수자동연동 사용
-                    CurrentSetup.AutoRegist = IIf(Left(Value, 1) = "Y", True, False)
+                    CurrentSetup.AutoRegist = (Left(Value, 1) = "Y")
                     CurrentSetup.ARinterlockP = Mid(Value, 3, 1)
                     CurrentSetup.ARSaup = Mid(Value, 5, 1)
-                    CurrentSetup.ARtest = IIf(Mid(Value, 7, 1) = "Y", True, False)
+                    CurrentSetup.ARtest = (Mid(Value, 7, 1) = "Y")
                     CurrentSetup.ARykjupsu = Mid(Value, 9, 1)
                     XmlMake(doc, pnode, cNode, Attr, "AutoRegist", CurrentSetup.AutoRegist)
                     XmlMake(doc, pnode, cNode, Attr, "ARinterlockP", CurrentSetup.ARinterlockP)
@@ -1684,7 +1679,7 @@ Public Class clsSetupRead
                     XmlMake(doc, pnode, cNode, Attr, "ARtest", CurrentSetup.ARtest)
                     XmlMake(doc, pnode, cNode, Attr, "ARykjupsu", CurrentSetup.ARykjupsu)
                 Case 221 '키오스크 사용
-                    CurrentSetup.Kiosk = IIf(Left(Value, 1) = "Y", True, False)
+                    CurrentSetup.Kiosk = (Left(Value, 1) = "Y")
                     CurrentSetup.KioskinterlockP = Mid(Value, 3, 1)
                     CurrentSetup.KioskGubun = Mid(Value, 5, 1)
                     XmlMake(doc, pnode, cNode, Attr, "Kiosk", CurrentSetup.Kiosk)
@@ -1701,7 +1696,7 @@ Public Class clsSetupRead
                         XmlMake(doc, pnode, cNode, Attr, "DdocdocCertPW", CurrentSetup.DdocdocCertPW)
                     End If
                 Case 223 'ProfileKey 추가
-                    CurrentSetup.KakaoBizMsgUse = IIf(Left(Value, 1) = "Y", True, False)
+                    CurrentSetup.KakaoBizMsgUse = (Left(Value, 1) = "Y")
                     Dim t2 = Split(Value, ",")
                     ' The key and the XML nodes are updated only when a second field exists. The
                     ' use flag is always set.
@@ -1743,8 +1738,6 @@ Public Class clsSetupRead
         Dim strValue As String
         Dim sQuery As String
         Dim DtTable As DataTable
-
-        Dim buffer As New StringBuilder(80)
 
         Dim SusaSubType As Short
         SuPath = Trim(SetupPath)
@@ -2153,7 +2146,7 @@ Public Class clsSetupRead
             StrSize = Len(Myung)
         End If
         Dim Myungkan() As String
-        ReDim Preserve Myungkan(StrSize)
+        ReDim Myungkan(StrSize)
         Dim I As Integer
         Dim Myung_kan As String
         Myung_kan = ""
@@ -2175,8 +2168,6 @@ Public Class clsSetupRead
     ''' to cs2002 stays on the connection for every later user of Con.
     ''' </summary>
     Private Function DB_SELECT(sQuery As String, _Con As MySqlConnection) As DataTable
-        RTrim(sQuery)
-
         Dim Mda As New MySqlDataAdapter
         Dim Mcmd As New MySqlCommand
         Dim Md As New DataTable
