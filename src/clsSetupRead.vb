@@ -2006,64 +2006,38 @@ Public Class clsSetupRead
         Dim Buffer As New StringBuilder(80)
         Dim SuClient, DbSeq, ip, Port, ID, PWD, dbName, AESData As String
         SuClient = AppPath & "SuClient.ini"
-        Dim AppName, KeyName, Default_Renamed As String
+        Dim AppName, KeyName, lpDefault As String
         AppName = "0002"
         KeyName = "01"
-        Default_Renamed = " "
+        lpDefault = " "
         ' One 80-character buffer is reused for every key. Each call replaces its contents, and
         ' values over 79 characters are truncated.
-        GetPrivateProfileString(AppName, KeyName, Default_Renamed, Buffer, 80, SuClient)
-        Dim TmpStr As String = Buffer.ToString
-        Dim Cnt As Integer = 0
-        dbName = Trim(GetStr(TmpStr, Cnt))
+        GetPrivateProfileString(AppName, KeyName, lpDefault, Buffer, Buffer.Capacity, SuClient)
+        dbName = Trim(GetStr(Buffer.ToString))
 
-        AppName = "0002"
         KeyName = "02"
-        Default_Renamed = " "
-        GetPrivateProfileString(AppName, KeyName, Default_Renamed, Buffer, 80, SuClient)
-        TmpStr = Buffer.ToString
-        Cnt = 0
-        ip = Trim(GetStr(TmpStr, Cnt))
+        GetPrivateProfileString(AppName, KeyName, lpDefault, Buffer, Buffer.Capacity, SuClient)
+        ip = Trim(GetStr(Buffer.ToString))
 
-        AppName = "0002"
         KeyName = "04"
-        Default_Renamed = " "
-        GetPrivateProfileString(AppName, KeyName, Default_Renamed, Buffer, 80, SuClient)
-        TmpStr = Buffer.ToString
-        Cnt = 0
-        ID = Trim(GetStr(TmpStr, Cnt))
+        GetPrivateProfileString(AppName, KeyName, lpDefault, Buffer, Buffer.Capacity, SuClient)
+        ID = Trim(GetStr(Buffer.ToString))
 
-        AppName = "0002"
         KeyName = "05"
-        Default_Renamed = " "
-        GetPrivateProfileString(AppName, KeyName, Default_Renamed, Buffer, 80, SuClient)
-        TmpStr = Buffer.ToString
-        Cnt = 0
-        PWD = Trim(GetStr(TmpStr, Cnt))
+        GetPrivateProfileString(AppName, KeyName, lpDefault, Buffer, Buffer.Capacity, SuClient)
+        PWD = Trim(GetStr(Buffer.ToString))
 
-        AppName = "0002"
         KeyName = "106"
-        Default_Renamed = " "
-        GetPrivateProfileString(AppName, KeyName, Default_Renamed, Buffer, 80, SuClient)
-        TmpStr = Buffer.ToString
-        Cnt = 0
-        Port = Trim(GetStr(TmpStr, Cnt))
+        GetPrivateProfileString(AppName, KeyName, lpDefault, Buffer, Buffer.Capacity, SuClient)
+        Port = Trim(GetStr(Buffer.ToString))
 
-        AppName = "0002"
         KeyName = "107"
-        Default_Renamed = " "
-        GetPrivateProfileString(AppName, KeyName, Default_Renamed, Buffer, 80, SuClient)
-        TmpStr = Buffer.ToString
-        Cnt = 0
-        AESData = Trim(GetStr(TmpStr, Cnt))
+        GetPrivateProfileString(AppName, KeyName, lpDefault, Buffer, Buffer.Capacity, SuClient)
+        AESData = Trim(GetStr(Buffer.ToString))
 
-        AppName = "0002"
         KeyName = "108"
-        Default_Renamed = " "
-        GetPrivateProfileString(AppName, KeyName, Default_Renamed, Buffer, 80, SuClient)
-        TmpStr = Buffer.ToString
-        Cnt = 0
-        DbSeq = Trim(GetStr(TmpStr, Cnt))
+        GetPrivateProfileString(AppName, KeyName, lpDefault, Buffer, Buffer.Capacity, SuClient)
+        DbSeq = Trim(GetStr(Buffer.ToString))
 
         ' A missing user and a missing password show different messages. Both return False before
         ' any connection attempt.
@@ -2235,7 +2209,7 @@ Public Class clsSetupRead
 
         Dim Buffer As StringBuilder
         Buffer = New StringBuilder(255)
-        GetPrivateProfileString(iniSec, iniCode, "", Buffer, 255, iniFile)
+        GetPrivateProfileString(iniSec, iniCode, "", Buffer, Buffer.Capacity, iniFile)
         Return Buffer.ToString
 
     End Function
