@@ -1137,7 +1137,7 @@ Public Class clsSetupRead
                 Case 110 'Setup101
                     CurrentSetup.Setup101 = Trim(Value)
                     XmlMake(doc, pnode, cNode, Attr, "Setup101", CurrentSetup.Setup101)
-                Case 111 'Setup104, Setup 106
+                Case 111 'Setup104, Setup106
                     CurrentSetup.Setup104 = Left(Trim(Value), 1)
                     CurrentSetup.Setup106 = Mid(Trim(Value), 3, 8)
                     ' A value that is not a valid yyyymmdd date gets the fixed default.
@@ -1739,7 +1739,7 @@ Public Class clsSetupRead
         Dim sQuery As String
         Dim DtTable As DataTable
 
-        Dim SusaSubType As Short
+        Dim prevKwamok As Short
         SuPath = Trim(SetupPath)
         If Trim(SuPath) <> "" And Right(SuPath, 1) <> "\" Then SuPath = SuPath & "\"
         If Trim(SuPath) = "" Or Dir(SuPath, vbDirectory) = "" Then
@@ -1782,9 +1782,9 @@ Public Class clsSetupRead
             ReDim Preserve KwaSetups(kwamok)
             ' A new element is opened only when the unit differs from the previous row's. This
             ' groups each unit's settings under one element only because the query sorts by
-            ' su_kwamok. SusaSubType starts at 0, so the first row (unit 1 or above) always opens
+            ' su_kwamok. prevKwamok starts at 0, so the first row (unit 1 or above) always opens
             ' one. The name comes from the Short value: su_kwamok '03' becomes element "사업자3".
-            If Not kwamok = SusaSubType Then cnode = doc.CreateElement("사업자" & kwamok) : pnode.AppendChild(cnode)
+            If Not kwamok = prevKwamok Then cnode = doc.CreateElement("사업자" & kwamok) : pnode.AppendChild(cnode)
             recno = Trim(DtRow("su_no"))
             ' Applied to every per-unit value, not only paths. Trailing spaces are removed and
             ' every "/" becomes "\", so "a/b" is stored as "a\b". This includes names, numbers and
@@ -1906,7 +1906,7 @@ Public Class clsSetupRead
                 Case 35 'Bank
                     KwaSetups(kwamok).Bank = strValue
                     XmlMake(doc, cnode, cnode1, attr, "Bank", KwaSetups(kwamok).Bank)
-                Case 36 'Bankuname
+                Case 36 'BankName
                     KwaSetups(kwamok).BankName = strValue
                     XmlMake(doc, cnode, cnode1, attr, "BankName", KwaSetups(kwamok).BankName)
                 Case 37
@@ -1980,7 +1980,7 @@ Public Class clsSetupRead
                     XmlMake(doc, cnode, cnode1, attr, "kSetup23", KwaSetups(kwamok).kSetup23)
             End Select
             ' Remembers this row's unit for the grouping test on the next row.
-            SusaSubType = kwamok
+            prevKwamok = kwamok
         Next
 
         xmlString = doc.OuterXml
@@ -2122,8 +2122,8 @@ Public Class clsSetupRead
         Dim Myungkan() As String
         ReDim Myungkan(StrSize)
         Dim I As Integer
-        Dim Myung_kan As String
-        Myung_kan = ""
+        Dim Result As String
+        Result = ""
         For I = 1 To StrSize
             Myungkan(I) = Mid(Myung, I, 1)
 
@@ -2132,9 +2132,9 @@ Public Class clsSetupRead
             ElseIf Myungkan(I) = "'" Then
                 Myungkan(I) = "`"
             End If
-            Myung_kan = Myung_kan & Myungkan(I)
+            Result = Result & Myungkan(I)
         Next I
-        Return Myung_kan
+        Return Result
     End Function
 
     ''' <summary>
