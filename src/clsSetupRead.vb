@@ -911,7 +911,7 @@ Public Class clsSetupRead
                     XmlMake(doc, pnode, cNode, Attr, "Setup5", CurrentSetup.Setup5)
                 Case 59
                     ' This compares case-sensitively: a lower-case "y" reads as False. The same
-                    ' holds for the tests of rows 215 to 223.
+                    ' holds for the tests of rows 216 to 223.
                     CurrentSetup.YeyakNotAuto = (Left(Value, 1) = "Y")
                 Case 60
                     CurrentSetup.Setup9 = Value
